@@ -198,12 +198,12 @@ Public Class Cl_Comissoes
         Dim strSQL As String = String.Empty
         Dim MDT As DataTable
 
-        strSQL = " Select cast(Anoproc as nvarchar(4))+'/'+substring('00'+cast(mesproc as nvarchar(2)),2,2) as Periodo,Vendedor+'/'+NomeVendedor as Comercial, "
+        strSQL = " Select cast(Anoproc as nvarchar(4))+'/'+right('00'+cast(mesproc as nvarchar(2)),2) as Periodo,Vendedor+'/'+NomeVendedor as Comercial, "
         strSQL = strSQL & " case when Tipo=1 then 'Recolha' else 'Recibo' End as Tipo , "
         strSQL = strSQL & " IdDoc, Data, Cliente, NomeCliente, NoJantes, TipoCom, Doc,  ComUnit, Valor, Comissao "
         strSQL = strSQL & " From isi_COM_ComissoesCalculadas  "
         strSQL = strSQL & " where AnoProc=" & iAno & " and MesProc>=" & iMesI & " and MesProc<=" & iMesF & " and Vendedor>='" & sVendI & "' and Vendedor<='" & sVendF & "'  "
-        strSQL = strSQL & " order by cast(Anoproc as nvarchar(4))+'/'+substring('00'+cast(mesproc as nvarchar(2)),2,2),Vendedor,Tipo,Data "
+        strSQL = strSQL & " order by cast(Anoproc as nvarchar(4))+'/'+right('00'+cast(mesproc as nvarchar(2)),2),Vendedor,Tipo,Data "
 
         Dim cDS As New Geral.AcessoDados
         cDS.ConectionString = Variaveis.mySession.ConnectionString.ToString()

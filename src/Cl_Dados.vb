@@ -260,7 +260,7 @@ Public Class Cl_Dados
 
         If sModelo > "" Then sSql += " and le.Modelo like '" & Replace(sModelo, "'", "''") & "' "
 
-        If sMatricula > "" Then sSql += " and le.Matricul like '" & Replace(sMatricula, "'", "''") & "' "
+        If sMatricula > "" Then sSql += " and le.Matricula like '" & Replace(sMatricula, "'", "''") & "' "
 
         If sTamanho > "" Then sSql += " and le.Tamanho like '" & Replace(sTamanho, "'", "''") & "' "
 
