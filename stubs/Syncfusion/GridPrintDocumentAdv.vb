@@ -48,10 +48,17 @@ Namespace Syncfusion.GridHelperClasses
         Private myScale As Single
         Private myPage As Integer
         Private myFonts As Dictionary(Of GridShownRowKind, Font)
+        Private Shared ReadOnly OnMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
 
         Public Sub New(ByVal tableControl As GridTableControl)
             myGrid = tableControl.Grid
         End Sub
+
+        Private ReadOnly Property IsPreview As Boolean
+            Get
+                Return PrintController IsNot Nothing AndAlso PrintController.IsPreview
+            End Get
+        End Property
 
         Protected Overrides Sub OnBeginPrint(ByVal e As PrintEventArgs)
             MyBase.OnBeginPrint(e)
@@ -69,14 +76,6 @@ Namespace Syncfusion.GridHelperClasses
             myPageStarts = Nothing
             myPage = 0
         End Sub
-
-        Private Shared ReadOnly OnMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
-
-        Private ReadOnly Property IsPreview As Boolean
-            Get
-                Return PrintController IsNot Nothing AndAlso PrintController.IsPreview
-            End Get
-        End Property
 
         ''' <summary>Mono's preview draws every page on a bitmap of the paper's portrait size, whatever
         ''' Landscape says; there a landscape page becomes a paper as wide as the paper is long.</summary>
