@@ -6,16 +6,22 @@ Imports VALSANOR.Tests.BaseDados
 <Collection("BaseDados")>
 Public Class Comissoes
 
+    ''' <summary>Shows the screen and does what Processamento does on its confirmation, for 2026
+    ''' from iMesI to iMesF; answers the stored commissions as LerComissoes_Imp reads them.</summary>
+    Friend Shared Function Processa(ByVal f As frmMapaComissoes, ByVal iMesI As Short, ByVal iMesF As Short, ByVal bRecolhas As Boolean) As DataTable
+        f.Show()
+        f.cb_Ano.SelectedItem = CShort(2026)
+        f.cb_Mes_I.SelectedIndex = iMesI - 1
+        f.Cb_Mes_F.SelectedIndex = iMesF - 1
+        Dim c As New Cl_Comissoes
+        c.ApagarComissoesCalculadas(iMesI, iMesF, 2026, f.Tb_Com_I.Text, f.Tb_Com_F.Text)
+        If bRecolhas Then f.ProcessarRecolhas() Else f.ProcessarGuias() : f.ProcessarRecibos()
+        Return c.LerComissoes_Imp(2026, iMesI, iMesF, f.Tb_Com_I.Text, f.Tb_Com_F.Text)
+    End Function
+
     Private Shared Function Processa(ByVal iMesI As Short, ByVal iMesF As Short, ByVal bRecolhas As Boolean) As DataTable
         Using f As New frmMapaComissoes
-            f.Show()
-            f.cb_Ano.SelectedItem = CShort(2026)
-            f.cb_Mes_I.SelectedIndex = iMesI - 1
-            f.Cb_Mes_F.SelectedIndex = iMesF - 1
-            Dim c As New Cl_Comissoes
-            c.ApagarComissoesCalculadas(iMesI, iMesF, 2026, f.Tb_Com_I.Text, f.Tb_Com_F.Text)
-            If bRecolhas Then f.ProcessarRecolhas() Else f.ProcessarGuias() : f.ProcessarRecibos()
-            Return c.LerComissoes_Imp(2026, iMesI, iMesF, f.Tb_Com_I.Text, f.Tb_Com_F.Text)
+            Return Processa(f, iMesI, iMesF, bRecolhas)
         End Using
     End Function
 

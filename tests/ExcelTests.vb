@@ -63,14 +63,7 @@ Public Class ExcelTests
     Public Sub Comissoes_GravaExcel_LinhasDasComissoesESomaDoValor()
         Dim sFicheiro = Path.Combine(Path.GetTempPath(), "valsanor_comiss.xlsx")
         Using f As New frmMapaComissoes
-            f.Show()
-            f.cb_Ano.SelectedItem = CShort(2026)
-            f.cb_Mes_I.SelectedIndex = 0
-            f.Cb_Mes_F.SelectedIndex = 2
-            Dim c As New Cl_Comissoes
-            c.ApagarComissoesCalculadas(1, 3, 2026, f.Tb_Com_I.Text, f.Tb_Com_F.Text)
-            f.ProcessarRecolhas()
-            f.GravaExcel(sFicheiro, c.LerComissoes_Imp(2026, 1, 3, f.Tb_Com_I.Text, f.Tb_Com_F.Text))
+            f.GravaExcel(sFicheiro, Comissoes.Processa(f, 1, 3, True))
         End Using
         Dim sh = Abre(sFicheiro)
         Assert.Equal({"A1:M1", "A3:M3", "A5:M5"}, Juntas(sh))

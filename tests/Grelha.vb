@@ -93,14 +93,7 @@ Public Class Grelha
     <Fact>
     Public Sub MapaComissoes_AgrupadoPorPeriodoEComercialComTotais()
         Using f As New frmMapaComissoes
-            f.Show()
-            f.cb_Ano.SelectedItem = CShort(2026)
-            f.cb_Mes_I.SelectedIndex = 0
-            f.Cb_Mes_F.SelectedIndex = 2
-            Dim c As New Cl_Comissoes
-            c.ApagarComissoesCalculadas(1, 3, 2026, f.Tb_Com_I.Text, f.Tb_Com_F.Text)
-            f.ProcessarRecolhas()
-            f.CarregaGrelhaImp(c.LerComissoes_Imp(2026, 1, 3, f.Tb_Com_I.Text, f.Tb_Com_F.Text))
+            f.CarregaGrelhaImp(Comissoes.Processa(f, 1, 3, True))
             Assert.Equal({"Período: 2026/01 - 3 Items", "Comercial: V1/Ana - 1 Items", "Recolha", "Total", "Comercial: V2/Rui - 2 Items",
                           "Recolha", "Recolha", "Total", "Total", "Período: 2026/02 - 1 Items", "Comercial: V1/Ana - 1 Items", "Recolha", "Total", "Total", "Total"},
                          f.GrelhaImp.ShownRows().Skip(1).Select(Function(r) r.Texts(0)))

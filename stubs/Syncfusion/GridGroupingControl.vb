@@ -47,7 +47,6 @@ Namespace Syncfusion.Windows.Forms.Grid.Grouping
             AddHandler myView.ColumnHeaderMouseClick, AddressOf View_ColumnHeaderMouseClick
             AddHandler myView.CurrentCellChanged, AddressOf View_CurrentCellChanged
             AddHandler myView.RowPrePaint, AddressOf View_RowPrePaint
-            AddHandler myView.KeyDown, Sub(s, e) OnKeyDown(e)
             AddHandler myView.ColumnWidthChanged, Sub(s, e) PlaceFilterBoxes()
         End Sub
 
