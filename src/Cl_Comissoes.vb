@@ -325,6 +325,7 @@ Public Class Cl_Comissoes
         strSQL = strSQL & " And c.ano=" & iAno & ""
         strSQL = strSQL & " And month(c.Data)>=" & iMesI & " and month(c.Data)<=" & iMesF & " "
         strSQL = strSQL & " and u.NUMJANTES >'' " & sWhere & " "
+        strSQL = strSQL & " and c.Vendedor>='" & sCom_I & "' and c.Vendedor<='" & sCom_F & "' "
         strSQL = strSQL & " order by c.Vendedor, Tipo, c.Data"
 
         Dim cDS As New Geral.AcessoDados
@@ -364,6 +365,7 @@ Public Class Cl_Comissoes
         strSQL = strSQL & " where  " & " c.nvias<>-1 and c.serie<>'0' " & sWhere & " "
         strSQL = strSQL & " And c.ano=" & iAno & ""
         strSQL = strSQL & " And month(c.Data)>=" & iMesI & " And month(c.Data)<=" & iMesF & " "
+        strSQL = strSQL & " and c.Vendedor>='" & sCom_I & "' and c.Vendedor<='" & sCom_F & "' "
         strSQL = strSQL & " And "
         strSQL = strSQL & " (Select top 1 concat(tpdocum,'/',NNumDoc,'/',Serie,'/',Ano) from DOCGCLIN as ll"
         strSQL = strSQL & " where ll.OrDoc = c.TpDoc And ll.orNum = c.NNUMDOC "

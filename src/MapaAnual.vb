@@ -647,7 +647,11 @@ Public Class MapaAnual
         ' here.
         If sFich <> "" Then
             GravaExcel(sFich)
-            Process.Start(sFich, 1)
+            Try
+                Process.Start(sFich, 1)
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, "Mapas Análise")
+            End Try
         End If
 
     End Sub

@@ -953,7 +953,11 @@ Public Class frmMapaComissoes
 
             If sFicheiroExcel <> "" Then
                 GravaExcel(sFicheiroExcel, dtTemp)
-                System.Diagnostics.Process.Start(sFicheiroExcel, 1)
+                Try
+                    System.Diagnostics.Process.Start(sFicheiroExcel, 1)
+                Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, "Mapas Análise")
+                End Try
             End If
         End If
 

@@ -1,6 +1,6 @@
 ' Commissions through frmMapaComissoes' own ProcessarRecolhas, ProcessarGuias and ProcessarRecibos,
 ' after the deletion that Processamento does on its confirmation, read back by LerComissoes_Imp;
-' and the first start with no .isi file.
+' what a narrower salesperson range stores; and the first start with no .isi file.
 Imports VALSANOR.Tests.BaseDados
 
 <Collection("BaseDados")>
@@ -38,6 +38,27 @@ Public Class Comissoes
         Assert.Equal({"2026/01|V1/Ana|Recibo|OR A/5|05-01-2026|GTC/7/A/2026|300|15", "2026/01|V2/Rui|Recibo|OR A/9|15-01-2026||40|4",
                       "2026/03|V1/Ana|Recibo|||REC/2026/A/1-FT/2026/A/12|50|2.5", "2026/03|V1/Ana|Recibo|GTC A/7|20-01-2026|REC/2026/A/1-FT/2026/A/12|100|5"},
                      Linhas(Processa(1, 3, False), "Periodo", "Comercial", "Tipo", "IdDoc", "Data", "Doc", "Valor", "Comissao"))
+    End Sub
+
+    <Fact>
+    Public Sub IntervaloDeComerciais_SoGravaOsDoIntervalo_IgualAoRepetir()
+        Executa("delete from isi_COM_ComissoesCalculadas")
+        For Each bRecolhas In {True, False}
+            Dim guardadas As String() = Nothing
+            For i = 1 To 2
+                Using f As New frmMapaComissoes
+                    f.Show()
+                    f.Tb_Com_I.Text = "V1"
+                    f.Tb_Com_F.Text = "V1"
+                    Processa(f, 1, 3, bRecolhas)
+                End Using
+                Dim agora = Linhas(Consulta("select * from isi_COM_ComissoesCalculadas order by Tipo, IdDoc, Doc"), "Vendedor", "Tipo", "IdDoc", "Doc")
+                If i = 2 Then Assert.Equal(guardadas, agora)
+                guardadas = agora
+            Next
+            Assert.NotEmpty(guardadas)
+            Assert.All(guardadas, Sub(l) Assert.StartsWith("V1|", l))
+        Next
     End Sub
 
     <Fact>

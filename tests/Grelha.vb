@@ -82,6 +82,10 @@ Public Class Grelha
             linhas = Mostradas(f.Grid)
             Assert.Equal(4, linhas.Length)
             Assert.Equal("Totais||||||3|110,00||||||||||", linhas.Last())
+            ' A new Atualizar empties the filter bar along with its filters.
+            f.bt_Atual.PerformClick()
+            Application.DoEvents()
+            Assert.Equal({"", "10"}, {f.Grid.Controls.OfType(Of Panel)().Single().Controls.Cast(Of Control)().Single(Function(c) CStr(c.Tag) = "Marca").Text, CStr(Mostradas(f.Grid).Length)})
             ' Terminadas: the finished guides' orders, by date.
             f.Cb_Terminadas.Checked = True
             f.bt_Atual.PerformClick()

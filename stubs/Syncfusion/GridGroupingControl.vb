@@ -75,6 +75,7 @@ Namespace Syncfusion.Windows.Forms.Grid.Grouping
             Set(ByVal value As Object)
                 myDataSource = value
                 myFilters.Clear()
+                myFilterBar.Controls.Clear()
                 mySortColumn = Nothing
                 Table.CurrentRecord = Nothing
                 TableDescriptor.Columns.Clear()
