@@ -78,14 +78,15 @@ Public Class Grelha
             Assert.Equal(10, linhas.Length)
             Assert.Equal("Totais||||||14|610,00|||||||16|4|2|", linhas.Last())
             ' The filter bar keeps the records whose Marca starts with the text typed, and the totals follow.
-            f.Grid.Controls.OfType(Of Panel)().Single().Controls.Cast(Of Control)().Single(Function(c) CStr(c.Tag) = "Marca").Text = "au"
+            Dim marca = Function() f.Grid.Controls.OfType(Of Panel)().Single().Controls.Cast(Of Control)().Single(Function(c) CStr(c.Tag) = "Marca")
+            marca().Text = "au"
             linhas = Mostradas(f.Grid)
             Assert.Equal(4, linhas.Length)
             Assert.Equal("Totais||||||3|110,00||||||||||", linhas.Last())
             ' A new Atualizar empties the filter bar along with its filters.
             f.bt_Atual.PerformClick()
             Application.DoEvents()
-            Assert.Equal({"", "10"}, {f.Grid.Controls.OfType(Of Panel)().Single().Controls.Cast(Of Control)().Single(Function(c) CStr(c.Tag) = "Marca").Text, CStr(Mostradas(f.Grid).Length)})
+            Assert.Equal({"", "10"}, {marca().Text, CStr(Mostradas(f.Grid).Length)})
             ' Terminadas: the finished guides' orders, by date.
             f.Cb_Terminadas.Checked = True
             f.bt_Atual.PerformClick()
