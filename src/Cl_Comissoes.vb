@@ -72,12 +72,12 @@ Public Class Cl_Comissoes
 
         'CABEÇALHO
         strSQL = " Select * From isi_COM_Comerciais  "
-        strSQL = strSQL & " where Comercial ='" & sComerc & "' "
+        strSQL = strSQL & " where Comercial =@Comerc "
 
         Dim cDS As New Geral.AcessoDados
         cDS.ConectionString = Variaveis.mySession.ConnectionString.ToString()
 
-        MDT = cDS.DataTable_Get(strSQL)
+        MDT = cDS.DataTable_Get(strSQL, New SqlClient.SqlParameter("@Comerc", sComerc))
         cDS = Nothing
 
         Return MDT
@@ -168,12 +168,12 @@ Public Class Cl_Comissoes
         Dim strSQL As String = String.Empty
         Dim MDT As DataTable
 
-        strSQL = " Select * From isi_COM_ComissoesCalculadas  where AnoProc=" & iAno & " and MesProc>=" & iMesI & " and MesProc<=" & iMesF & "  and Vendedor>='" & sCom_I & "' and Vendedor<='" & sCom_F & "' "
+        strSQL = " Select * From isi_COM_ComissoesCalculadas  where AnoProc=@Ano and MesProc>=" & iMesI & " and MesProc<=" & iMesF & "  and Vendedor>=@Com_I and Vendedor<=@Com_F "
 
         Dim cDS As New Geral.AcessoDados
         cDS.ConectionString = Variaveis.mySession.ConnectionString.ToString()
 
-        MDT = cDS.DataTable_Get(strSQL)
+        MDT = cDS.DataTable_Get(strSQL, New SqlClient.SqlParameter("@Ano", iAno), New SqlClient.SqlParameter("@Com_I", sCom_I), New SqlClient.SqlParameter("@Com_F", sCom_F))
         cDS = Nothing
 
         Return MDT
@@ -184,14 +184,14 @@ Public Class Cl_Comissoes
         Dim strSQL As String = String.Empty
         Dim bRet As Boolean = False
 
-        strSQL = "DELETE FROM isi_COM_ComissoesCalculadas where AnoProc=" & iAno & " and MesProc>=" & iMesI & " and MesProc<=" & iMesF & "  and Vendedor>='" & sCom_I & "' and Vendedor<='" & sCom_F & "' "
+        strSQL = "DELETE FROM isi_COM_ComissoesCalculadas where AnoProc=@Ano and MesProc>=" & iMesI & " and MesProc<=" & iMesF & "  and Vendedor>=@Com_I and Vendedor<=@Com_F "
 
         Dim cDS As New Geral.AcessoDados
         cDS.ConectionString = Variaveis.mySession.ConnectionString.ToString()
 
-        bRet = cDS.ExecutaSql(strSQL)
+        bRet = cDS.ExecutaSql(strSQL, New SqlClient.SqlParameter("@Ano", iAno), New SqlClient.SqlParameter("@Com_I", sCom_I), New SqlClient.SqlParameter("@Com_F", sCom_F))
         cDS = Nothing
-        Return True
+        Return bRet
     End Function
     Public Function LerComissoes_Imp(ByVal iAno As Int16, iMesI As Int16, iMesF As Int16,
                                      ByVal sVendI As String, sVendF As String) As DataTable
@@ -202,13 +202,13 @@ Public Class Cl_Comissoes
         strSQL = strSQL & " case when Tipo=1 then 'Recolha' else 'Recibo' End as Tipo , "
         strSQL = strSQL & " IdDoc, Data, Cliente, NomeCliente, NoJantes, TipoCom, Doc,  ComUnit, Valor, Comissao "
         strSQL = strSQL & " From isi_COM_ComissoesCalculadas  "
-        strSQL = strSQL & " where AnoProc=" & iAno & " and MesProc>=" & iMesI & " and MesProc<=" & iMesF & " and Vendedor>='" & sVendI & "' and Vendedor<='" & sVendF & "'  "
+        strSQL = strSQL & " where AnoProc=" & iAno & " and MesProc>=" & iMesI & " and MesProc<=" & iMesF & " and Vendedor>=@Com_I and Vendedor<=@Com_F  "
         strSQL = strSQL & " order by cast(Anoproc as nvarchar(4))+'/'+right('00'+cast(mesproc as nvarchar(2)),2),Vendedor,Tipo,Data "
 
         Dim cDS As New Geral.AcessoDados
         cDS.ConectionString = Variaveis.mySession.ConnectionString.ToString()
 
-        MDT = cDS.DataTable_Get(strSQL)
+        MDT = cDS.DataTable_Get(strSQL, New SqlClient.SqlParameter("@Com_I", sVendI), New SqlClient.SqlParameter("@Com_F", sVendF))
         cDS = Nothing
 
         Return MDT
@@ -325,13 +325,13 @@ Public Class Cl_Comissoes
         strSQL = strSQL & " And c.ano=" & iAno & ""
         strSQL = strSQL & " And month(c.Data)>=" & iMesI & " and month(c.Data)<=" & iMesF & " "
         strSQL = strSQL & " and u.NUMJANTES >'' " & sWhere & " "
-        strSQL = strSQL & " and c.Vendedor>='" & sCom_I & "' and c.Vendedor<='" & sCom_F & "' "
+        strSQL = strSQL & " and c.Vendedor>=@Com_I and c.Vendedor<=@Com_F "
         strSQL = strSQL & " order by c.Vendedor, Tipo, c.Data"
 
         Dim cDS As New Geral.AcessoDados
         cDS.ConectionString = Variaveis.mySession.ConnectionString.ToString()
 
-        MDT = cDS.DataTable_Get(strSQL)
+        MDT = cDS.DataTable_Get(strSQL, New SqlClient.SqlParameter("@Com_I", sCom_I), New SqlClient.SqlParameter("@Com_F", sCom_F))
         cDS = Nothing
 
         Return MDT
@@ -365,7 +365,7 @@ Public Class Cl_Comissoes
         strSQL = strSQL & " where  " & " c.nvias<>-1 and c.serie<>'0' " & sWhere & " "
         strSQL = strSQL & " And c.ano=" & iAno & ""
         strSQL = strSQL & " And month(c.Data)>=" & iMesI & " And month(c.Data)<=" & iMesF & " "
-        strSQL = strSQL & " and c.Vendedor>='" & sCom_I & "' and c.Vendedor<='" & sCom_F & "' "
+        strSQL = strSQL & " and c.Vendedor>=@Com_I and c.Vendedor<=@Com_F "
         strSQL = strSQL & " And "
         strSQL = strSQL & " (Select top 1 concat(tpdocum,'/',NNumDoc,'/',Serie,'/',Ano) from DOCGCLIN as ll"
         strSQL = strSQL & " where ll.OrDoc = c.TpDoc And ll.orNum = c.NNUMDOC "
@@ -376,7 +376,7 @@ Public Class Cl_Comissoes
         Dim cDS As New Geral.AcessoDados
         cDS.ConectionString = Variaveis.mySession.ConnectionString.ToString()
 
-        MDT = cDS.DataTable_Get(strSQL)
+        MDT = cDS.DataTable_Get(strSQL, New SqlClient.SqlParameter("@Com_I", sCom_I), New SqlClient.SqlParameter("@Com_F", sCom_F))
         cDS = Nothing
 
         Return MDT
@@ -390,7 +390,7 @@ Public Class Cl_Comissoes
         strSQL = "INSERT INTO [isi_COM_ComissoesCalculadas] "
         strSQL = strSQL & " ([AnoProc],[MesProc],[Vendedor],[NomeVendedor],[Tipo],[IdDoc],[Data],[Cliente],[NomeCliente],[NoJantes],[TipoCom],[Doc],[ComUnit], "
         strSQL = strSQL & " [Valor],[Comissao])"
-        strSQL = strSQL & " VALUES (" & r("AnoProc") & "," & r("MesProc") & ",'" & r("Vendedor") & "','" & r("NomeVendedor") & "'," & r("Tipo") & ",'" & r("IdDoc") & "','" & Format(r("Data"), "yyyy-MM-dd") & "', "
+        strSQL = strSQL & " VALUES (" & r("AnoProc") & "," & r("MesProc") & ",'" & r("Vendedor") & "','" & Replace(r("NomeVendedor").ToString, "'", "''") & "'," & r("Tipo") & ",'" & r("IdDoc") & "','" & Format(r("Data"), "yyyy-MM-dd") & "', "
         strSQL = strSQL & " '" & r("Cliente") & "','" & r("NomeCliente") & "','" & Replace(r("NoJantes"), ",", ".") & "','" & r("TipoCom") & "' , '" & r("Doc") & "','" & Replace(r("ComUnit"), ",", ".") & "', "
         strSQL = strSQL & " '" & Replace(r("Valor"), ",", ".") & "', '" & Replace(r("ComTotal"), ",", ".") & "' "
         strSQL = strSQL & " ) "
@@ -434,7 +434,7 @@ Public Class Cl_Comissoes
         strSQL = "INSERT INTO [isi_COM_ComissoesCalculadas] "
         strSQL = strSQL & " ([AnoProc],[MesProc],[Vendedor],[NomeVendedor],[Tipo],[IdDoc],[Data],[Cliente],[NomeCliente],[NoJantes],[TipoCom],[Doc],[ComUnit], "
         strSQL = strSQL & " [Valor],[Comissao])"
-        strSQL = strSQL & " VALUES (" & iAno & "," & iMes & ",'" & sComercial & "','" & sNomeVendedor & "',2,'" & sIdDoc & "', "
+        strSQL = strSQL & " VALUES (" & iAno & "," & iMes & ",'" & sComercial & "','" & Replace(sNomeVendedor, "'", "''") & "',2,'" & sIdDoc & "', "
 
         If dData = "01-01-1900" Then
             strSQL = strSQL & " Null ,"

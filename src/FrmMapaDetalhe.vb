@@ -268,6 +268,7 @@ Public Class FrmMapaDetalhe
             dlg.UseAntiAlias = True
             dlg.WindowState = FormWindowState.Maximized
             dlg.ShowDialog()
+            dlg.Dispose()
         Else
             Dim oPrint As New System.Windows.Forms.PrintDialog
             oPrint.Document = Myreport
@@ -275,6 +276,7 @@ Public Class FrmMapaDetalhe
                 Myreport.Print()
             End If
         End If
+        Myreport.Dispose()
     End Sub
     Private Sub Pd_DrawGridPrintHeader(ByVal sender As Object, ByVal e As GridPrintHeaderFooterTemplateArgs)
         Dim rect As System.Drawing.Rectangle = e.DrawRectangle
@@ -290,6 +292,7 @@ Public Class FrmMapaDetalhe
         e.Graphics.DrawString(sTexto, headerPrintFont, solidBrush, New RectangleF(rect.Location.X + 10, rect.Location.Y + 10, e.DrawRectangle.Width, e.DrawRectangle.Height), formatL)
         headerPrintFont.Dispose()
         formatL.Dispose()
+        solidBrush.Dispose()
     End Sub
 
     Private Sub Pd_DrawGridPrintFooter(ByVal sender As Object, ByVal e As GridPrintHeaderFooterTemplateArgs)

@@ -241,6 +241,7 @@ Public Class FrmMapaProducao
         e.Graphics.DrawString(Titulo, myFont, myBrush, New RectangleF(rect.Location.X + 10, rect.Location.Y + 10, e.DrawRectangle.Width, e.DrawRectangle.Height), sf)
         myFont.Dispose()
         sf.Dispose()
+        myBrush.Dispose()
     End Sub
 
     Private Sub Pd_DrawGridPrintFooter(ByVal sender As Object, ByVal e As GridPrintHeaderFooterTemplateArgs)
@@ -274,9 +275,9 @@ Public Class FrmMapaProducao
 
     Private Sub Bt_Excel_Click(sender As Object, e As EventArgs) Handles Bt_Excel.Click
         Dim FicheiroExcel As String = OpenFile_Excel()
-        ' The extension is only examined when the full path holds exactly one dot. Any other path
+        ' The extension is only examined when the file name holds exactly one dot. Any other name
         ' gets .xlsx appended.
-        Dim Combinacao() As String = Split(FicheiroExcel, ".", , CompareMethod.Binary)
+        Dim Combinacao() As String = Split(IO.Path.GetFileName(FicheiroExcel), ".", , CompareMethod.Binary)
 
         ' A cancelled dialog returns Nothing, which VB compares as equal to "". So both the
         ' renaming and the export are skipped.
@@ -714,7 +715,7 @@ Public Class FrmMapaProducao
 
             If sTemp(i) > "" Then
                 sWhere = sWhere + "c.Tpdoc= '" + sTemp(i).Replace("'", "''") + "' "
-                If i <> intu Then
+                If sTemp.Skip(i + 1).Any(Function(t) t > "") Then
                     sWhere = sWhere + " OR "
                 End If
             End If

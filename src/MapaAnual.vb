@@ -988,6 +988,7 @@ Public Class MapaAnual
 
         printFont.Dispose()
         sf.Dispose()
+        br.Dispose()
     End Sub
 
     Private Sub Pd_DrawGridPrintFooter(ByVal sender As Object, ByVal e As GridPrintHeaderFooterTemplateArgs)

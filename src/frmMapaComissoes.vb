@@ -425,8 +425,12 @@ Public Class frmMapaComissoes
         If MsgBox("Confirma o processamento de Comissões? ", vbQuestion + vbYesNo + vbDefaultButton2, "") = vbYes Then
 
             ' Calculated commissions for the year, month range and salesperson range are deleted
-            ' before they are written again.
-            oComiss.ApagarComissoesCalculadas(iMesI, iMesF, iAno, Tb_Com_I.Text, Tb_Com_F.Text)
+            ' before they are written again. When the deletion fails, nothing is written.
+            If Not oComiss.ApagarComissoesCalculadas(iMesI, iMesF, iAno, Tb_Com_I.Text, Tb_Com_F.Text) Then
+                MsgBox("Não foi possível apagar as comissões calculadas!", MsgBoxStyle.Critical, "Mapas Análise")
+                Pode = False
+                Exit Sub
+            End If
 
             ' Collections mode uses recolhas only. The other mode processes guides and then
             ' receipts.
@@ -899,6 +903,7 @@ Public Class frmMapaComissoes
         e.Graphics.DrawString(sLine, fnt, b, New RectangleF(bounds.Location.X + 10, bounds.Location.Y + 10, e.DrawRectangle.Width, e.DrawRectangle.Height), sf)
         fnt.Dispose()
         sf.Dispose()
+        b.Dispose()
 
 
     End Sub
@@ -1180,7 +1185,7 @@ Public Class frmMapaComissoes
 
             If sTemp(x) > "" Then
                 sWhere = sWhere & "c.Tpdoc= '" & sTemp(x).Replace("'", "''") & "' "
-                If x <> y Then
+                If sTemp.Skip(x + 1).Any(Function(t) t > "") Then
                     sWhere = sWhere & " OR "
                 End If
             End If

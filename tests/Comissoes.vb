@@ -1,6 +1,7 @@
 ' Commissions through frmMapaComissoes' own ProcessarRecolhas, ProcessarGuias and ProcessarRecibos,
 ' after the deletion that Processamento does on its confirmation, read back by LerComissoes_Imp;
-' what a narrower salesperson range stores; and the first start with no .isi file.
+' what a narrower salesperson range stores, and a deletion that fails; and the first start with no .isi file.
+Imports Npgsql
 Imports VALSANOR.Tests.BaseDados
 
 <Collection("BaseDados")>
@@ -28,15 +29,15 @@ Public Class Comissoes
     <Fact>
     Public Sub Recolhas_JantesVezesTaxaDoTipoDeCliente_SemDobrarAoRepetir()
         Processa(1, 3, True)
-        Assert.Equal({"2026/01|V1/Ana|Recolha|OR A/5|4|2.5|10", "2026/01|V2/Rui|Recolha|OR A/9|1|3|3",
-                      "2026/01|V2/Rui|Recolha|OR A/6|2|3|6", "2026/02|V1/Ana|Recolha|OR A/7|1|0|0"},
+        Assert.Equal({"2026/01|V1/Ana D'Abreu|Recolha|OR A/5|4|2.5|10", "2026/01|V2/Rui|Recolha|OR A/9|1|3|3",
+                      "2026/01|V2/Rui|Recolha|OR A/6|2|3|6", "2026/02|V1/Ana D'Abreu|Recolha|OR A/7|1|0|0"},
                      Linhas(Processa(1, 3, True), "Periodo", "Comercial", "Tipo", "IdDoc", "NoJantes", "ComUnit", "Comissao"))
     End Sub
 
     <Fact>
     Public Sub Recibos_GuiasEPagamentosDasFaturasPorOrigem()
-        Assert.Equal({"2026/01|V1/Ana|Recibo|OR A/5|05-01-2026|GTC/7/A/2026|300|15", "2026/01|V2/Rui|Recibo|OR A/9|15-01-2026||40|4",
-                      "2026/03|V1/Ana|Recibo|||REC/2026/A/1-FT/2026/A/12|50|2.5", "2026/03|V1/Ana|Recibo|GTC A/7|20-01-2026|REC/2026/A/1-FT/2026/A/12|100|5"},
+        Assert.Equal({"2026/01|V1/Ana D'Abreu|Recibo|OR A/5|05-01-2026|GTC/7/A/2026|300|15", "2026/01|V2/Rui|Recibo|OR A/9|15-01-2026||40|4",
+                      "2026/03|V1/Ana D'Abreu|Recibo|||REC/2026/A/1-FT/2026/A/12|50|2.5", "2026/03|V1/Ana D'Abreu|Recibo|GTC A/7|20-01-2026|REC/2026/A/1-FT/2026/A/12|100|5"},
                      Linhas(Processa(1, 3, False), "Periodo", "Comercial", "Tipo", "IdDoc", "Data", "Doc", "Valor", "Comissao"))
     End Sub
 
@@ -49,7 +50,8 @@ Public Class Comissoes
                 Using f As New frmMapaComissoes
                     f.Show()
                     f.Tb_Com_I.Text = "V1"
-                    f.Tb_Com_F.Text = "V1"
+                    ' The second time the range ends in V1', a quote that stays text.
+                    f.Tb_Com_F.Text = If(i = 1, "V1", "V1'")
                     Processa(f, 1, 3, bRecolhas)
                 End Using
                 Dim agora = Linhas(Consulta("select * from isi_COM_ComissoesCalculadas order by Tipo, IdDoc, Doc"), "Vendedor", "Tipo", "IdDoc", "Doc")
@@ -59,6 +61,21 @@ Public Class Comissoes
             Assert.NotEmpty(guardadas)
             Assert.All(guardadas, Sub(l) Assert.StartsWith("V1|", l))
         Next
+        ' A deletion that fails (the rows locked by another session past the command timeout)
+        ' answers False, and Processamento then writes nothing.
+        Dim sAntes = mySession.ConnectionString
+        Using cn As New NpgsqlConnection(Ligacao)
+            cn.Open()
+            Using tr = cn.BeginTransaction(), cmd As New NpgsqlCommand("select * from isi_com_comissoescalculadas for update", cn, tr)
+                cmd.ExecuteNonQuery()
+                mySession.ConnectionString = sAntes & ";Command Timeout=1"
+                Try
+                    Assert.False(New Cl_Comissoes().ApagarComissoesCalculadas(1, 3, 2026, "V1", "V1"))
+                Finally
+                    mySession.ConnectionString = sAntes
+                End Try
+            End Using
+        End Using
     End Sub
 
     <Fact>

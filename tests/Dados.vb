@@ -65,7 +65,7 @@ Public Class Dados
 
     <Fact>
     Public Sub Comerciais_UmENomeOuZero()
-        Assert.Equal({"1", "Ana"}, New Cl_Validacoes().Comerciais("v1"))
+        Assert.Equal({"1", "Ana D'Abreu"}, New Cl_Validacoes().Comerciais("v1"))
         Assert.Equal({"0"}, New Cl_Validacoes().Comerciais("V9"))
     End Sub
 

@@ -70,8 +70,8 @@ Public Class ExcelTests
         Assert.Equal({"Mapa de Comissões", "", "Ano  2026   Meses  Janeiro  a Março", "", "Comerciais 0    zzzzz", sHoje}, Celulas(sh, "A1:A6"))
         Assert.Equal({"Período|Comercial|Tipo|Id.Doc.|Data|Cliente|Nome Cliente|No.Jantes|Tp.Com.|Doc.|Com.Unit.|Valor|Vlr.Com."}, Celulas(sh, "A8:M8"))
         ' Columns A Período, B Comercial, C Tipo, D Id.Doc., F Cliente, H No.Jantes, K Com.Unit., M Vlr.Com.
-        Assert.Equal({"2026/01|V1/Ana|Recolha|OR A/5|C1|4.00|2.50|10.00", "2026/01|V2/Rui|Recolha|OR A/9|C2|1.00|3.00|3.00",
-                      "2026/01|V2/Rui|Recolha|OR A/6|C2|2.00|3.00|6.00", "2026/02|V1/Ana|Recolha|OR A/7|C3|1.00|0.00|0.00"},
+        Assert.Equal({"2026/01|V1/Ana D'Abreu|Recolha|OR A/5|C1|4.00|2.50|10.00", "2026/01|V2/Rui|Recolha|OR A/9|C2|1.00|3.00|3.00",
+                      "2026/01|V2/Rui|Recolha|OR A/6|C2|2.00|3.00|6.00", "2026/02|V1/Ana D'Abreu|Recolha|OR A/7|C3|1.00|0.00|0.00"},
                      Celulas(sh, "A9:M12").Select(Function(l) String.Join("|", l.Split("|"c).Where(Function(x, i) {0, 1, 2, 3, 5, 7, 10, 12}.Contains(i)))))
         Assert.True(DateUtil.IsCellDateFormatted(sh.GetRow(8).GetCell(4)))
         Assert.Equal(New Date(2026, 1, 5), sh.GetRow(8).GetCell(4).DateCellValue)

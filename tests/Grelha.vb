@@ -87,9 +87,15 @@ Public Class Grelha
             f.bt_Atual.PerformClick()
             Application.DoEvents()
             Assert.Equal({"", "10"}, {marca().Text, CStr(Mostradas(f.Grid).Length)})
-            ' Terminadas: the finished guides' orders, by date.
-            f.Cb_Terminadas.Checked = True
-            f.bt_Atual.PerformClick()
+            ' Terminadas: the finished guides' orders, by date; a list of guide types that ends in a comma reads the same.
+            Dim ini = File.ReadAllText(BaseDados.FicheiroIni)
+            File.WriteAllText(BaseDados.FicheiroIni, ini.Replace("GuiasTerminadas=GTC", "GuiasTerminadas=GTC,"))
+            Try
+                f.Cb_Terminadas.Checked = True
+                f.bt_Atual.PerformClick()
+            Finally
+                File.WriteAllText(BaseDados.FicheiroIni, ini)
+            End Try
             Assert.Equal({"05-01-2026|20-01-2026|OR/2026/A/5/1", "15-01-2026|20-01-2026|OR/2026/A/9/1"},
                          f.Grid.ShownRows().Where(Function(r) r.Record IsNot Nothing).Select(Function(r) String.Join("|", r.Texts.Take(3))))
         End Using
@@ -99,8 +105,8 @@ Public Class Grelha
     Public Sub MapaComissoes_AgrupadoPorPeriodoEComercialComTotais()
         Using f As New frmMapaComissoes
             f.CarregaGrelhaImp(Comissoes.Processa(f, 1, 3, True))
-            Assert.Equal({"Período: 2026/01 - 3 Items", "Comercial: V1/Ana - 1 Items", "Recolha", "Total", "Comercial: V2/Rui - 2 Items",
-                          "Recolha", "Recolha", "Total", "Total", "Período: 2026/02 - 1 Items", "Comercial: V1/Ana - 1 Items", "Recolha", "Total", "Total", "Total"},
+            Assert.Equal({"Período: 2026/01 - 3 Items", "Comercial: V1/Ana D'Abreu - 1 Items", "Recolha", "Total", "Comercial: V2/Rui - 2 Items",
+                          "Recolha", "Recolha", "Total", "Total", "Período: 2026/02 - 1 Items", "Comercial: V1/Ana D'Abreu - 1 Items", "Recolha", "Total", "Total", "Total"},
                          f.GrelhaImp.ShownRows().Skip(1).Select(Function(r) r.Texts(0)))
             Assert.Equal({"4,00", "10,00", "3,00", "9,00", "7,00", "19,00", "1,00", "0,00", "1,00", "0,00", "8,00", "19,00"},
                          f.GrelhaImp.ShownRows().Where(Function(r) r.Summary IsNot Nothing).SelectMany(Function(r) {r.Texts(5), r.Texts(9)}))

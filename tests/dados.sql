@@ -6,7 +6,7 @@
 -- COMISS: receipt REC A/1 (10-03) pays 250 of FT A/12's 1000, all of FS A/2 (a type that
 --   ExcluirRecibos leaves out) and NC A/3 (a type VerificaFT does not find).
 insert into ccusto values ('CC1', 'Obras'), ('CC3', 'Loja');
-insert into vendedor values ('V1', 'Ana', 5), ('V2', 'Rui', 10);
+insert into vendedor values ('V1', 'Ana D''Abreu', 5), ('V2', 'Rui', 10);
 insert into clientes values ('C1', 'Auto Lda', 'T1'), ('C2', 'Pneus D''Ouro', 'T2'), ('C3', 'Sem Tipo', null);
 insert into tiptera values ('T1', '2,50'), ('T2', '3');
 insert into tpdoc values ('FT', 2, 4, 1), ('FS', 2, 4, 1), ('NC', 2, 4, 2);

@@ -1,17 +1,20 @@
 ' Stands in for Geral.AcessoDados, the maker's data access class: hands the program's T-SQL to
 ' PostgreSQL through Npgsql, first rewritten to PostgreSQL with SQL Server's meaning (the rest
 ' of that meaning is in stubs/sqlserver.sql), and names the result columns as SQL Server would.
+Imports System.Data.SqlClient
 Imports System.Text.RegularExpressions
 Imports Npgsql
+Imports NpgsqlTypes
 
 Public Class AcessoDados
 
     Public Property ConectionString As String
 
-    ''' <summary>Runs a query; a failed one throws.</summary>
-    Public Function DataTable_Get(ByVal sSql As String) As DataTable
+    ''' <summary>Runs a query, with the values of its @ parameters; a failed one throws.</summary>
+    Public Function DataTable_Get(ByVal sSql As String, ParamArray parametros() As SqlParameter) As DataTable
         Dim dt As New DataTable
         Using cn As New NpgsqlConnection(ConectionString), da As New NpgsqlDataAdapter(PostgreSql(sSql), cn)
+            da.SelectCommand.Parameters.AddRange(Valores(parametros))
             da.Fill(dt)
         End Using
         Dim nomes = NomesColunas(sSql)
@@ -21,19 +24,20 @@ Public Class AcessoDados
         Return dt
     End Function
 
-    Public Function ExecutaSql(ByVal sSql As String) As Boolean
-        Return ExecutaSqlEmTransacao(New List(Of String) From {sSql})
+    Public Function ExecutaSql(ByVal sSql As String, ParamArray parametros() As SqlParameter) As Boolean
+        Return ExecutaSqlEmTransacao(New List(Of String) From {sSql}, parametros)
     End Function
 
-    ''' <summary>All the statements in one transaction: True when committed, False (rolled back)
-    ''' when one fails.</summary>
-    Public Function ExecutaSqlEmTransacao(ByVal lista As List(Of String)) As Boolean
+    ''' <summary>All the statements in one transaction, each with the values of its @ parameters:
+    ''' True when committed, False (rolled back) when one fails.</summary>
+    Public Function ExecutaSqlEmTransacao(ByVal lista As List(Of String), ParamArray parametros() As SqlParameter) As Boolean
         Try
             Using cn As New NpgsqlConnection(ConectionString)
                 cn.Open()
                 Using tr = cn.BeginTransaction()
                     For Each s In lista
                         Using cmd As New NpgsqlCommand(PostgreSql(s), cn, tr)
+                            cmd.Parameters.AddRange(Valores(parametros))
                             cmd.ExecuteNonQuery()
                         End Using
                     Next
@@ -44,6 +48,14 @@ Public Class AcessoDados
         Catch ex As Exception
             Return False
         End Try
+    End Function
+
+    ' SQL Server's parameters for Npgsql. Text goes untyped, so that PostgreSQL reads it as the type
+    ' it meets, as SQL Server converts it.
+    Private Shared Function Valores(ByVal parametros() As SqlParameter) As NpgsqlParameter()
+        Return parametros.Select(Function(p) If(TypeOf p.Value Is String,
+                                                New NpgsqlParameter(p.ParameterName, NpgsqlDbType.Unknown) With {.Value = p.Value},
+                                                New NpgsqlParameter(p.ParameterName, p.Value))).ToArray()
     End Function
 
     ' String literals are set aside as ^A<n>^B while the rest is rewritten.
