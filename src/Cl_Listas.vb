@@ -8,7 +8,6 @@ Public Class Cl_Listas
         Dim V As New Cl_Dados
         Dim dt As New DataTable
         Dim sCod As String = String.Empty
-        Dim lista_e As String = String.Empty
         Dim tabela As Syncfusion.Grouping.Record
         Dim lista As New Geral.Lista
 
@@ -48,7 +47,6 @@ Public Class Cl_Listas
         Dim V As New Cl_Dados
         Dim dt As New DataTable
         Dim sCod As String = String.Empty
-        Dim lista_e As String = String.Empty
         Dim tabela As Syncfusion.Grouping.Record
         Dim lista As New Geral.Lista
 

@@ -280,15 +280,13 @@ Public Class FrmMapaDetalhe
     End Sub
     Private Sub Pd_DrawGridPrintHeader(ByVal sender As Object, ByVal e As GridPrintHeaderFooterTemplateArgs)
         Dim rect As System.Drawing.Rectangle = e.DrawRectangle
-        Dim strSize As New System.Drawing.SizeF(rect.Width \ 3, rect.Height * 0.8F)
         Dim solidBrush As SolidBrush = New SolidBrush(Color.Black)
         Dim headerPrintFont As New System.Drawing.Font("Arial", 14, FontStyle.Bold)
         Dim formatL As New System.Drawing.StringFormat
-        Dim sTexto, sValor As String
-        sTexto = "" : sValor = ""
+        Dim sTexto As String
         formatL.Alignment = StringAlignment.Center
         formatL.LineAlignment = StringAlignment.Near
-        sTexto = "Mapa de Custos - Detalhe" + Chr(13) + Chr(10)
+        sTexto = "Mapa de Custos - Detalhe" + vbCrLf
         e.Graphics.DrawString(sTexto, headerPrintFont, solidBrush, New RectangleF(rect.Location.X + 10, rect.Location.Y + 10, e.DrawRectangle.Width, e.DrawRectangle.Height), formatL)
         headerPrintFont.Dispose()
         formatL.Dispose()

@@ -219,13 +219,11 @@ Public Class FrmMapaProducao
     End Sub
     Private Sub Pd_DrawGridPrintHeader(ByVal sender As Object, ByVal e As GridPrintHeaderFooterTemplateArgs)
         Dim rect As Rectangle = e.DrawRectangle
-        Dim size As New SizeF(rect.Width \ 3, rect.Height * 0.8F)
         Dim wideStampColor As Color = System.Drawing.Color.Black
         Dim myBrush As New SolidBrush(wideStampColor)
         Dim myFont As New Font("Arial", 14, FontStyle.Bold)
         Dim sf As New StringFormat
         Dim Titulo As String = ""
-        Dim StrCl As String = ""
         sf.Alignment = StringAlignment.Center
         sf.LineAlignment = StringAlignment.Near
         ' Terminadas is tested first, so it takes precedence over Pendentes in the title.
@@ -342,7 +340,7 @@ Public Class FrmMapaProducao
                     workbook.SaveAs(FicheiroExcel)
 
                     ' The saved file opens in the application associated with its extension.
-                    System.Diagnostics.Process.Start(FicheiroExcel, CStr(1))
+                    System.Diagnostics.Process.Start(FicheiroExcel, 1)
                 End Using
 
 

@@ -545,7 +545,7 @@ Public Class MapaAnual
 
             Dim sumr As GridSummaryRowDescriptor = New GridSummaryRowDescriptor("row 1", "Totais", sumcJan)
             sumr.SummaryColumns.AddRange(New GridSummaryColumnDescriptor() {sumcFev, sumcMar, sumcAbr, sumcMai, sumcJun, sumcJul, sumcAgo, sumcSet, sumcOut, sumcNov, sumcDez, sumcTot})
-            sumr.Appearance.AnySummaryCell.Interior = New Syncfusion.Drawing.BrushInfo(System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(231, Byte), Integer), CType(CType(162, Byte), Integer)))
+            sumr.Appearance.AnySummaryCell.Interior = New Syncfusion.Drawing.BrushInfo(System.Drawing.Color.FromArgb(255, 231, 162))
 
             .TableDescriptor.SummaryRows.Add(sumr)
 
@@ -967,7 +967,6 @@ Public Class MapaAnual
 
     Private Sub Pd_DrawGridPrintHeader(ByVal sender As Object, ByVal e As GridPrintHeaderFooterTemplateArgs)
         Dim rect As Rectangle = e.DrawRectangle
-        Dim recSize As SizeF = New SizeF(CSng(rect.Width \ 3), rect.Height * 0.8F)
         Dim col As Color = Color.Black
         Dim br As New SolidBrush(col)
         Dim printFont As New Font("Arial", 14, FontStyle.Bold)
@@ -975,7 +974,6 @@ Public Class MapaAnual
 
         Dim sf As StringFormat = New StringFormat()
         Dim str As String = ""
-        Dim str1 As String = ""
 
 
         sf.Alignment = StringAlignment.Center

@@ -823,9 +823,7 @@ Public Class frmMapaComissoes
             Dim srow As New GridSummaryRowDescriptor("sum", "Total", ssum)
             srow.SummaryColumns.AddRange(New GridSummaryColumnDescriptor() {ssum1})
 
-            srow.Appearance.AnySummaryCell.Interior = New Syncfusion.Drawing.BrushInfo(Color.FromArgb(CType(CType(255, Byte), Integer),
-                                                               CType(CType(231, Byte), Integer),
-                                                               CType(CType(162, Byte), Integer)))
+            srow.Appearance.AnySummaryCell.Interior = New Syncfusion.Drawing.BrushInfo(Color.FromArgb(255, 231, 162))
             .TableDescriptor.SummaryRows.Add(srow)
 
         End With
@@ -875,7 +873,6 @@ Public Class frmMapaComissoes
     Private Sub Pd_DrawGridPrintHeader(ByVal sender As Object, ByVal e As Syncfusion.GridHelperClasses.GridPrintHeaderFooterTemplateArgs)
 
         Dim bounds As Rectangle = e.DrawRectangle
-        Dim sz As SizeF = New SizeF(bounds.Width \ 3, bounds.Height * 0.8F)
 
         Dim clr As Color = Color.Black
 
