@@ -725,7 +725,7 @@ Public Class FrmMapaProducao
     ''' </summary>
     Sub ActGrelha(Grid As GridGroupingControl, ByVal bPodeAdicionar As Boolean, ByVal bPodeApagar As Boolean, ByVal bPodeEditar As Boolean)
         With Grid
-            .GridVisualStyles = Syncfusion.Windows.Forms.GridVisualStyles.NonDefault
+            .GridVisualStyles = Syncfusion.Windows.Forms.GridVisualStyles.Metro
 
             .EnableAutoSize = True
 

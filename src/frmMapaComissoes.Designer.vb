@@ -276,7 +276,7 @@ Partial Class frmMapaComissoes
         Me.GrelhaImp.ShowCurrentCellBorderBehavior = Syncfusion.Windows.Forms.Grid.GridShowCurrentCellBorder.GrayWhenLostFocus
         Me.GrelhaImp.Size = New System.Drawing.Size(148, 140)
         Me.GrelhaImp.TabIndex = 837
-        Me.GrelhaImp.TableDescriptor.Appearance.GroupCaptionRowHeaderCell.AutoCompleteInEditMode = Syncfusion.Windows.Forms.Grid.GridComboSelectionOptions.Default
+        Me.GrelhaImp.TableDescriptor.Appearance.GroupCaptionRowHeaderCell.AutoCompleteInEditMode = Syncfusion.Windows.Forms.Grid.GridComboSelectionOptions.None
         Me.GrelhaImp.Text = "GridGroupingControl1"
         Me.GrelhaImp.TopLevelGroupOptions.ShowAddNewRecordAfterDetails = False
         Me.GrelhaImp.TopLevelGroupOptions.ShowAddNewRecordBeforeDetails = False

@@ -5,7 +5,7 @@
 Namespace Syncfusion.Windows.Forms
 
     Public Enum GridVisualStyles
-        NonDefault
+        Metro
         Office2016Colorful
         Office2016White
     End Enum
@@ -100,7 +100,7 @@ Namespace Syncfusion.Windows.Forms.Grid
     End Enum
 
     Public Enum GridComboSelectionOptions
-        [Default]
+        None
     End Enum
 
     Public Class GridFontInfo
