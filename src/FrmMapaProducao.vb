@@ -219,8 +219,8 @@ Public Class FrmMapaProducao
     End Sub
     Private Sub Pd_DrawGridPrintHeader(ByVal sender As Object, ByVal e As GridPrintHeaderFooterTemplateArgs)
         Dim rect As Rectangle = e.DrawRectangle
-        Dim wideStampColor As Color = System.Drawing.Color.Black
-        Dim myBrush As New SolidBrush(wideStampColor)
+        Dim corTexto As Color = System.Drawing.Color.Black
+        Dim myBrush As New SolidBrush(corTexto)
         Dim myFont As New Font("Arial", 14, FontStyle.Bold)
         Dim sf As New StringFormat
         Dim Titulo As String = ""
@@ -275,13 +275,13 @@ Public Class FrmMapaProducao
         Dim FicheiroExcel As String = OpenFile_Excel()
         ' The extension is only examined when the file name holds exactly one dot. Any other name
         ' gets .xlsx appended.
-        Dim Combinacao() As String = Split(IO.Path.GetFileName(FicheiroExcel), ".", , CompareMethod.Binary)
+        Dim aParte() As String = Split(IO.Path.GetFileName(FicheiroExcel), ".", , CompareMethod.Binary)
 
         ' A cancelled dialog returns Nothing, which VB compares as equal to "". So both the
         ' renaming and the export are skipped.
         If FicheiroExcel <> "" Then
-            If UBound(Combinacao) = 1 Then
-                If UCase(Combinacao(1)) = "XLS" Or UCase(Combinacao(1)) = "XLSX" Then
+            If UBound(aParte) = 1 Then
+                If UCase(aParte(1)) = "XLS" Or UCase(aParte(1)) = "XLSX" Then
                 Else
                     FicheiroExcel = FicheiroExcel & ".xlsx"
                 End If
@@ -301,10 +301,10 @@ Public Class FrmMapaProducao
                 'converte o grid para e exporta para um ficheiro excel
                 converterControl.ExportToExcel(Grid, FicheiroExcel, excelOptions)
 
-                Using Application As ExcelEngine = New ExcelEngine
+                Using excelEngine As ExcelEngine = New ExcelEngine
 
-                    Dim Application_ As IApplication = Application.Excel
-                    Dim workbook As IWorkbook = Application_.Workbooks.Open(FicheiroExcel, ExcelOpenType.Automatic)
+                    Dim application As IApplication = excelEngine.Excel
+                    Dim workbook As IWorkbook = application.Workbooks.Open(FicheiroExcel, ExcelOpenType.Automatic)
 
                     Dim appWorksheet As IWorksheet = workbook.Worksheets(0)
 
@@ -704,12 +704,12 @@ Public Class FrmMapaProducao
     ''' c.Tpdoc= 'GT' .
     ''' </summary>
     Sub Descodifica_Comum(sTemp() As String, ByRef sWhere As String)
-        Dim i, intu As Short
+        Dim i, iUltimo As Short
 
-        ' Split of an empty setting returns one empty element, so intu is 0 and nothing is added.
+        ' Split of an empty setting returns one empty element, so iUltimo is 0 and nothing is added.
         ' The caller then uses its default filter.
-        intu = UBound(sTemp)
-        For i = 0 To intu
+        iUltimo = UBound(sTemp)
+        For i = 0 To iUltimo
 
             If sTemp(i) > "" Then
                 sWhere = sWhere + "c.Tpdoc= '" + sTemp(i).Replace("'", "''") + "' "
@@ -897,45 +897,45 @@ Public Class FrmMapaProducao
             ' method runs on every refresh.
             .TableDescriptor.SummaryRows = Nothing
 
-            Dim column13 As GridSummaryColumnDescriptor = New GridSummaryColumnDescriptor()
-            column13.DataMember = "Valor"
-            column13.Format = "{Sum:### ### ##0.00}"
-            column13.Name = "TotalV"
+            Dim sumcValor As GridSummaryColumnDescriptor = New GridSummaryColumnDescriptor()
+            sumcValor.DataMember = "Valor"
+            sumcValor.Format = "{Sum:### ### ##0.00}"
+            sumcValor.Name = "TotalV"
             ' DoubleAggregate sums as Double even though Valor is Decimal in DtDocs. The format
             ' keeps two decimals for the value total only.
-            column13.SummaryType = SummaryType.DoubleAggregate
-            column13.Appearance.AnySummaryCell.HorizontalAlignment = GridHorizontalAlignment.Center
+            sumcValor.SummaryType = SummaryType.DoubleAggregate
+            sumcValor.Appearance.AnySummaryCell.HorizontalAlignment = GridHorizontalAlignment.Center
 
-            Dim column8 As GridSummaryColumnDescriptor = New GridSummaryColumnDescriptor()
-            column8.DataMember = "NoTampas"
-            column8.Format = "{Sum:### ### ##0;;' '}"
-            column8.Name = "TotalTmp"
-            column8.SummaryType = SummaryType.DoubleAggregate
-            column8.Appearance.AnySummaryCell.HorizontalAlignment = GridHorizontalAlignment.Center
+            Dim sumcTampas As GridSummaryColumnDescriptor = New GridSummaryColumnDescriptor()
+            sumcTampas.DataMember = "NoTampas"
+            sumcTampas.Format = "{Sum:### ### ##0;;' '}"
+            sumcTampas.Name = "TotalTmp"
+            sumcTampas.SummaryType = SummaryType.DoubleAggregate
+            sumcTampas.Appearance.AnySummaryCell.HorizontalAlignment = GridHorizontalAlignment.Center
 
-            Dim column9 As GridSummaryColumnDescriptor = New GridSummaryColumnDescriptor()
-            column9.DataMember = "NumPneus"
-            column9.Format = "{Sum:### ### ##0;;' '}"
-            column9.Name = "TotalPneus"
-            column9.SummaryType = SummaryType.DoubleAggregate
-            column9.Appearance.AnySummaryCell.HorizontalAlignment = GridHorizontalAlignment.Center
+            Dim sumcPneus As GridSummaryColumnDescriptor = New GridSummaryColumnDescriptor()
+            sumcPneus.DataMember = "NumPneus"
+            sumcPneus.Format = "{Sum:### ### ##0;;' '}"
+            sumcPneus.Name = "TotalPneus"
+            sumcPneus.SummaryType = SummaryType.DoubleAggregate
+            sumcPneus.Appearance.AnySummaryCell.HorizontalAlignment = GridHorizontalAlignment.Center
 
-            Dim column10 As GridSummaryColumnDescriptor = New GridSummaryColumnDescriptor()
-            column10.DataMember = "NumJantes"
-            column10.Format = "{Sum:### ### ##0;;' '}"
-            column10.Name = "TotalJantes"
-            column10.SummaryType = SummaryType.DoubleAggregate
-            column10.Appearance.AnySummaryCell.HorizontalAlignment = GridHorizontalAlignment.Center
+            Dim sumcJantes As GridSummaryColumnDescriptor = New GridSummaryColumnDescriptor()
+            sumcJantes.DataMember = "NumJantes"
+            sumcJantes.Format = "{Sum:### ### ##0;;' '}"
+            sumcJantes.Name = "TotalJantes"
+            sumcJantes.SummaryType = SummaryType.DoubleAggregate
+            sumcJantes.Appearance.AnySummaryCell.HorizontalAlignment = GridHorizontalAlignment.Center
 
-            Dim column11 As GridSummaryColumnDescriptor = New GridSummaryColumnDescriptor()
-            column11.DataMember = "PNeusNovos"
-            column11.Format = "{Sum:### ### ##0;;' '}"
-            column11.Name = "TotalPNovos"
-            column11.SummaryType = SummaryType.DoubleAggregate
-            column11.Appearance.AnySummaryCell.HorizontalAlignment = GridHorizontalAlignment.Center
+            Dim sumcPNovos As GridSummaryColumnDescriptor = New GridSummaryColumnDescriptor()
+            sumcPNovos.DataMember = "PNeusNovos"
+            sumcPNovos.Format = "{Sum:### ### ##0;;' '}"
+            sumcPNovos.Name = "TotalPNovos"
+            sumcPNovos.SummaryType = SummaryType.DoubleAggregate
+            sumcPNovos.Appearance.AnySummaryCell.HorizontalAlignment = GridHorizontalAlignment.Center
 
-            Dim row As GridSummaryRowDescriptor = New GridSummaryRowDescriptor("row 1", "Totais", column13)
-            row.SummaryColumns.AddRange(New GridSummaryColumnDescriptor() {column8, column9, column10, column11})
+            Dim row As GridSummaryRowDescriptor = New GridSummaryRowDescriptor("row 1", "Totais", sumcValor)
+            row.SummaryColumns.AddRange(New GridSummaryColumnDescriptor() {sumcTampas, sumcPneus, sumcJantes, sumcPNovos})
             row.Appearance.AnySummaryCell.Interior = New BrushInfo(Color.FromArgb(255, 231, 162))
 
             .TableDescriptor.SummaryRows.Add(row)

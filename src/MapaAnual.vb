@@ -840,23 +840,23 @@ Public Class MapaAnual
         End With
 
         '#######################################################################
-        Dim Start_EmpWeek As Short
-        Dim cStart_EmpWeek As String
-        Dim cEnd_EmpWeek As String
+        Dim i As Short
+        Dim sCelulaInicio As String
+        Dim sCelulaFim As String
         ' Each data row gets its total as a formula over C to N, which replaces the Tot value
         ' imported into column O.
-        For Start_EmpWeek = RowIndex + 1 To MaxRow
-            cStart_EmpWeek = "C" & Start_EmpWeek
-            cEnd_EmpWeek = "N" & Start_EmpWeek
-            sheet.Range("O" & Start_EmpWeek).Formula = "=SUM(" & cStart_EmpWeek & ":" & cEnd_EmpWeek & ")"
+        For i = RowIndex + 1 To MaxRow
+            sCelulaInicio = "C" & i
+            sCelulaFim = "N" & i
+            sheet.Range("O" & i).Formula = "=SUM(" & sCelulaInicio & ":" & sCelulaFim & ")"
         Next
         ' 67 to 79 are the character codes of "C" to "O". This writes a column total under each
         ' month and under Total, one blank row below the last data row.
-        For Start_EmpWeek = 67 To 79
+        For i = 67 To 79
 
-            cStart_EmpWeek = Chr(Start_EmpWeek) & RowIndex + 1
-            cEnd_EmpWeek = Chr(Start_EmpWeek) & MaxRow
-            sheet.Range(Chr(Start_EmpWeek) & (MaxRow + 2)).Formula = "=SUM(" & cStart_EmpWeek & ":" & cEnd_EmpWeek & ")"
+            sCelulaInicio = Chr(i) & RowIndex + 1
+            sCelulaFim = Chr(i) & MaxRow
+            sheet.Range(Chr(i) & (MaxRow + 2)).Formula = "=SUM(" & sCelulaInicio & ":" & sCelulaFim & ")"
         Next
 
         sheet.Range("B" & (MaxRow + 2) & ":B" & (MaxRow + 2)).Value = "Totais"

@@ -202,12 +202,12 @@ Public Class frmMapaComissoes
 
     Private Sub Bt_Com_I_Click(sender As Object, e As EventArgs) Handles Bt_Com_I.Click
         Dim oListas As New Cl_Listas
-        Dim iCodigo As String
+        Dim sCodigo As String
 
         ' An empty return means the lookup closed without a pick.
-        iCodigo = oListas.Comerciais()
-        If iCodigo > "" Then
-            Tb_Com_I.Text = iCodigo.ToString
+        sCodigo = oListas.Comerciais()
+        If sCodigo > "" Then
+            Tb_Com_I.Text = sCodigo.ToString
             Tb_Com_I.Select()
             bValidar = True
             ' Tab moves focus out so that Validating runs and fills the name label.
@@ -220,11 +220,11 @@ Public Class frmMapaComissoes
     End Sub
     Private Sub Bt_Com_F_Click(sender As Object, e As EventArgs) Handles Bt_Com_F.Click
         Dim oListas As New Cl_Listas
-        Dim iCodigo As String
+        Dim sCodigo As String
 
-        iCodigo = oListas.Comerciais()
-        If iCodigo > "" Then
-            Tb_Com_F.Text = iCodigo.ToString
+        sCodigo = oListas.Comerciais()
+        If sCodigo > "" Then
+            Tb_Com_F.Text = sCodigo.ToString
             Tb_Com_F.Select()
             bValidar = True
             SendKeys.Send("{TAB}")
